@@ -2,12 +2,13 @@ Imports System.Data.SqlClient
 
 Module Module1
     Public connectionString As String = "Data Source=Localhost;Initial Catalog=Store;Integrated Security=True"
-    Public Sub SetData(ByVal sqlStr As String)
+    Public Sub SetData(ByVal sqlStr As String, ByVal ParamArray parameters() As SqlParameter)
 
         Dim myConnection As New SqlConnection(connectionString)
         Dim myCommand As New SqlCommand(sqlStr, myConnection)
         myCommand.CommandType = CommandType.Text
         myCommand.CommandText = sqlStr
+        myCommand.Parameters.AddRange(parameters)
 
         myConnection.Open()
 

@@ -32,9 +32,6 @@ Public Class Orders
         DataGridView1.ColumnHeadersDefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
 
 
-        table = GetData("Select Products .* , Orders_rows.* , Products .Price *Orders_rows.Quantity Majmoo from Products join Orders_rows on Products .Product_id = Orders_rows.Product_id where Order_id = 29")
-
-
         If isnew = True Then
             DateTable = GetData(" SELECT IDENT_CURRENT ('Orders')+1")
         Else
@@ -42,6 +39,7 @@ Public Class Orders
         End If
 
         Fidtxt.Text = DateTable.Rows(0).Item(0).ToString
+        table = GetData("Select Products .* , Orders_rows.* , Products .Price *Orders_rows.Quantity Majmoo from Products join Orders_rows on Products .Product_id = Orders_rows.Product_id where Order_id = " & Fidtxt.Text)
 
         DataGridView1.DataSource = table
 
