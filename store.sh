@@ -26,18 +26,22 @@ database() {
     dotnet stubs/SqlServer/bin/out/SqlServer.dll "$1" 002_MyStores/src/Store.sql &
     server=$!
     trap 'kill $server' EXIT
-    for _ in $(seq 100); do (echo >/dev/tcp/127.0.0.1/1433) 2>/dev/null && return; sleep 0.2; done
+    for _ in $(seq 100); do
+        kill -0 $server && (echo >/dev/tcp/127.0.0.1/1433) 2>/dev/null && return
+        sleep 0.2
+    done
     echo "the SQL Server stand-in did not start" >&2; exit 1
 }
 
 case "${1:-}" in
 test)
-    build 001_MyStores/tests 002_MyStores/tests
+    build 001_MyStores/tests 002_MyStores/tests 003_MyStoresCsharp/tests
     printer
     rm -f "$top/tests.db"
     database "$top/tests.db"
     xvfb-run -a mono "$runner" 001_MyStores/tests/bin/Debug/net48/StoreDataSet1.Tests.dll \
-        002_MyStores/tests/bin/Debug/net48/MyStores.Tests.dll -parallel none | tee "$top/tests.log" || true
+        002_MyStores/tests/bin/Debug/net48/MyStores.Tests.dll \
+        003_MyStoresCsharp/tests/bin/Debug/net48/MyStoresCsharp.Tests.dll -parallel none | tee "$top/tests.log" || true
     awk '/Total:/ && !/GRAND/ { gsub(/,/, ""); t += $3; e += $5; f += $7; s += $9 }
          END { printf "%d passed, %d failed, %d skipped\n", t - e - f - s, e + f, s; exit (e + f > 0 || t == 0) }' "$top/tests.log"
     ;;

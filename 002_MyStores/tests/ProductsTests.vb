@@ -1,7 +1,9 @@
 Public Class ProductsTests
-    <Fact>
-    Public Sub AddEditDeleteAndEmptyName()
-        Dim form As New Products
+    <Theory>
+    <InlineData(GetType(Products))>
+    <InlineData(GetType(ProductsWithLinq))>
+    Public Sub AddEditDeleteAndEmptyName(ByVal formType As Type)
+        Dim form = CType(Activator.CreateInstance(formType), Form)
         form.Show()
         Find(form, "TextBox1").Text = "Pen"
         Find(form, "TextBox2").Text = "15"

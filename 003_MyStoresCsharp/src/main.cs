@@ -1,4 +1,3 @@
-using Microsoft.Reporting.WinForms;
 using System;
 using System.ComponentModel;
 using System.Data.Linq;
