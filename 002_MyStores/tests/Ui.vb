@@ -11,11 +11,15 @@ Module Ui
     End Function
 
     Function OpenForm(ByVal name As String) As Form
-        Return Application.OpenForms.OfType(Of Form)().SingleOrDefault(Function(f) f.Name = name)
+        Return Application.OpenForms.OfType(Of Form)().LastOrDefault(Function(f) f.GetType().Name = name)
     End Function
 
-    ''' <summary>Clicks the button, answers every message box with answer, and returns their texts.</summary>
-    Function Click(ByVal form As Form, ByVal button As String, Optional ByVal answer As DialogResult = DialogResult.Yes) As List(Of String)
+    ''' <summary>
+    ''' Clicks the button, answers every message box with answer, and returns their texts; seen, if
+    ''' given, gets each text before its box is answered.
+    ''' </summary>
+    Function Click(ByVal form As Form, ByVal button As String, Optional ByVal answer As DialogResult = DialogResult.Yes, _
+                   Optional ByVal seen As Action(Of String) = Nothing) As List(Of String)
         Dim shown As New List(Of String)
         Dim answered As New List(Of Form)
         Dim timer As New Timer With {.Interval = 50}
@@ -23,6 +27,7 @@ Module Ui
                                    For Each box In Application.OpenForms.OfType(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm" And Not answered.Contains(f)).ToList()
                                        answered.Add(box)
                                        shown.Add(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box))
+                                       If seen IsNot Nothing Then seen(shown.Last())
                                        box.DialogResult = answer
                                    Next
                                End Sub

@@ -234,12 +234,22 @@ class TSql
         }
         catch (SqliteException e)
         {
-            var m = Regex.Match(e.Message, @"no such (table|column): ([^'\s]+)");
-            if (m.Success) throw new SqlError(m.Groups[1].Value == "table" ? 208 : 207,
-                $"Invalid {(m.Groups[1].Value == "table" ? "object" : "column")} name '{m.Groups[2].Value}'.");
+            // SQLite's messages in SQL Server's words, where SqlClient's users see them.
+            foreach (var (pattern, number, message) in Messages)
+            {
+                var m = Regex.Match(e.Message, pattern);
+                if (m.Success) throw new SqlError(number, string.Format(message, m.Groups[1].Value));
+            }
             throw new SqlError(50000, e.Message.Replace("SQLite Error", "Error"));
         }
     }
+
+    static readonly (string, int, string)[] Messages =
+    {
+        (@"no such table: ([^'\s]+)", 208, "Invalid object name '{0}'."),
+        (@"no such column: ([^'\s]+)", 207, "Invalid column name '{0}'."),
+        (@"near ""(.*)"": syntax error", 102, "Incorrect syntax near '{0}'."),
+    };
 
     static string DeclaredType(SqliteDataReader r, int i)
     {
