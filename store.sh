@@ -17,6 +17,7 @@ build() {
 # The printer stand-in: CUPS with the cups-pdf virtual printer.
 printer() {
     pgrep -x cupsd >/dev/null || cupsd
+    for _ in $(seq 50); do lpstat -r >/dev/null 2>&1 && break; sleep 0.2; done
     lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -v cups-pdf:/ -P /usr/share/ppd/cups-pdf/CUPS-PDF_opt.ppd -E
     lpadmin -d PDF
 }

@@ -23,16 +23,19 @@ Public Class Print
 
     Private Sub productDocument_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs) Handles productDocument.PrintPage
         Dim font As New Font("Tahoma", 10)
-        Dim format As New StringFormat(StringFormatFlags.DirectionRightToLeft)
-        Dim right As Single = e.MarginBounds.Right
+        Dim format As New StringFormat With {.Alignment = StringAlignment.Far}
+        ' Two right-aligned columns, the name to the right of the price, near the left margin so that
+        ' every printer's page holds them.
+        Dim nameRight As Single = e.MarginBounds.Left + 450
+        Dim priceRight As Single = e.MarginBounds.Left + 150
         Dim y As Single = e.MarginBounds.Top
-        e.Graphics.DrawString("نام کالا", font, Brushes.Black, right, y, format)
-        e.Graphics.DrawString("قیمت", font, Brushes.Black, right - 250, y, format)
+        e.Graphics.DrawString("نام کالا", font, Brushes.Black, nameRight, y, format)
+        e.Graphics.DrawString("قیمت", font, Brushes.Black, priceRight, y, format)
         y += font.GetHeight(e.Graphics) * 2
         While rowIndex < data.Products.Count And y < e.MarginBounds.Bottom
             Dim row As StoreDataSet1.ProductsRow = data.Products(rowIndex)
-            e.Graphics.DrawString(row.Product_name, font, Brushes.Black, right, y, format)
-            If Not row.IsPriceNull Then e.Graphics.DrawString(row.Price.ToString, font, Brushes.Black, right - 250, y, format)
+            e.Graphics.DrawString(row.Product_name, font, Brushes.Black, nameRight, y, format)
+            If Not row.IsPriceNull Then e.Graphics.DrawString(row.Price.ToString, font, Brushes.Black, priceRight, y, format)
             y += font.GetHeight(e.Graphics)
             rowIndex += 1
         End While
