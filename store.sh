@@ -7,7 +7,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 top=$(pwd)
 export NTLM_USER_FILE=$top/stubs/SqlServer/ntlm-users MONO_IOMAP=all
-runner=$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
+runner=${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe
 
 build() {
     dotnet build -v q -nologo stubs/SqlServer -o stubs/SqlServer/bin/out
