@@ -149,8 +149,8 @@ class Session
         w.BVarChar(old);
     }
 
-    // One RPC request: a stored procedure by name, or sp_executesql (id 10) with the statement,
-    // its parameter declarations and then the named parameters.
+    // One RPC request: sp_executesql (id 10) with the statement, its parameter declarations and
+    // then the named parameters.
     void Rpc(byte[] data, Tds w)
     {
         var r = new TdsReader(data, SkipHeaders(data));
@@ -179,8 +179,6 @@ class TdsType
     public static readonly TdsType Int = new() { Code = 0x26, Length = 4 };
     public static readonly TdsType BigInt = new() { Code = 0x26, Length = 8 };
     public static readonly TdsType SmallInt = new() { Code = 0x26, Length = 2 };
-    public static readonly TdsType TinyInt = new() { Code = 0x26, Length = 1 };
-    public static readonly TdsType Bit = new() { Code = 0x68, Length = 1 };
     public static readonly TdsType Float = new() { Code = 0x6D, Length = 8 };
     public static readonly TdsType NVarChar = new() { Code = 0xE7, Length = 8000 };
 }
@@ -202,7 +200,7 @@ class TdsReader
         var t = new TdsType { Code = Byte() };
         switch (t.Code)
         {
-            case 0x26: case 0x68: case 0x6D: t.Length = Byte(); break;
+            case 0x26: t.Length = Byte(); break;
             case 0xE7: case 0xA7: case 0xEF: case 0xAF: t.Length = UShort(); Take(5); break;
             default: throw new NotSupportedException($"Parameter type 0x{t.Code:X2} is not supported.");
         }
@@ -227,7 +225,6 @@ class TdsReader
             bytes = Take(n);
         }
         if (t.IsText) return t.Code is 0xE7 or 0xEF ? Encoding.Unicode.GetString(bytes) : Encoding.Latin1.GetString(bytes);
-        if (t.Code == 0x6D) return bytes.Length == 4 ? BitConverter.ToSingle(bytes) : BitConverter.ToDouble(bytes);
         long v = 0;
         for (int i = bytes.Length - 1; i >= 0; i--) v = (v << 8) | bytes[i];
         return bytes.Length switch { 1 => v, 2 => (short)v, 4 => (int)v, _ => v };
@@ -316,14 +313,6 @@ class Tds
     {
         Byte(0xAC); UShort((ushort)ordinal); BVarChar(p.Name); Byte(1); Int(0); UShort(1);
         TypeInfo(p.Type);
-        if (p.Type.IsText && p.Type.Plp)
-        {
-            var b = value == null ? null : Encoding.Unicode.GetBytes(Convert.ToString(value));
-            Bytes(BitConverter.GetBytes(b == null ? -1L : b.Length));
-            if (b == null) return;
-            if (b.Length > 0) { Int(b.Length); Bytes(b); }
-            Int(0);
-        }
-        else Value(p.Type, value);
+        Value(p.Type, value);
     }
 }

@@ -24,7 +24,6 @@ class TSql
     record Exec(string ReturnVariable, string Procedure, List<(string Name, List<Token> Value)> Args) : Stmt;
     record Return(List<Token> Value) : Stmt;
     record CreateProcedure(string Name, List<string> Parameters, string Body) : Stmt;
-    record Nothing : Stmt;
 
     class Scope
     {
@@ -42,7 +41,7 @@ class TSql
     static readonly HashSet<string> StatementStarts = new(StringComparer.OrdinalIgnoreCase)
     {
         "select", "insert", "update", "delete", "if", "else", "begin", "end", "exec", "execute",
-        "create", "drop", "alter", "truncate", "set", "declare", "return", "print",
+        "create", "set", "return",
     };
 
     readonly SqliteConnection connection;
@@ -79,7 +78,7 @@ class TSql
         w.EndBatch();
     }
 
-    // An RPC request: sp_executesql or a stored procedure by name, with output parameters.
+    // An RPC request: sp_executesql (SqlClient's call for a command with parameters), with output parameters.
     public void Rpc(string procedure, List<Param> args, Tds w)
     {
         var scope = new Scope();
@@ -88,17 +87,10 @@ class TSql
             failed = null;
             try
             {
-                if (procedure.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase))
-                {
-                    foreach (var a in args.Skip(2)) scope.Variables[a.Name] = a.Value;
-                    Execute((string)args[0].Value, scope, w, true);
-                }
-                else
-                {
-                    foreach (var a in args) scope.Variables[a.Name] = a.Value;
-                    var named = args.Select(a => (a.Name, new List<Token> { new Token(Kind.Var, a.Name, 0, 0) })).ToList();
-                    scope.ReturnValue = Call(new Exec(null, procedure, named), scope, w);
-                }
+                if (!procedure.Equals("sp_executesql", StringComparison.OrdinalIgnoreCase))
+                    throw new SqlError(2812, $"Could not find stored procedure '{procedure}'.");
+                foreach (var a in args.Skip(2)) scope.Variables[a.Name] = a.Value;
+                Execute((string)args[0].Value, scope, w, true);
             }
             catch (SqlError e) { Fail(w, e.Number, e.Message, true); }
         }
@@ -157,7 +149,7 @@ class TSql
         }
     }
 
-    object Call(Exec exec, Scope scope, Tds w)
+    void Call(Exec exec, Scope scope, Tds w)
     {
         string[] parameters;
         string body;
@@ -185,7 +177,6 @@ class TSql
             if (inner.Returned) break;
         }
         if (exec.ReturnVariable != null) scope.Variables[exec.ReturnVariable] = inner.ReturnValue;
-        return inner.ReturnValue;
     }
 
     object Evaluate(List<Token> expression, Scope scope, string before, string after)
@@ -205,7 +196,7 @@ class TSql
     void RunSql(List<Token> tokens, Scope scope, Tds w, bool inProc)
     {
         string first = tokens[0].Lower;
-        if (first is "set" or "print") return; // session options and messages change nothing here
+        if (first == "set") return; // session options change nothing here
         var sql = Translate(tokens, scope, out var bind);
         byte done = inProc ? Tds.DONEINPROC : Tds.DONE;
         ushort command = first switch { "select" => 0xC1, "insert" => 0xC3, "delete" => 0xC4, "update" => 0xC5, _ => 0 };
@@ -265,10 +256,8 @@ class TSql
         {
             case "int": case "integer": return TdsType.Int;
             case "smallint": return TdsType.SmallInt;
-            case "tinyint": return TdsType.TinyInt;
             case "bigint": return TdsType.BigInt;
-            case "bit": return TdsType.Bit;
-            case "float": case "real": case "decimal": case "numeric": case "money": return TdsType.Float;
+            case "float": case "real": return TdsType.Float;
             case "nvarchar": case "varchar": case "nchar": case "char": case "text": case "ntext": return TdsType.NVarChar;
         }
         var present = values.Where(v => v != null).ToList();
@@ -420,9 +409,6 @@ class TSql
                     Stmt otherwise = null;
                     if (At("else")) { Pos++; otherwise = Statement(); }
                     return new If(condition, then, otherwise);
-                case "begin" when Pos + 1 < Tokens.Count && (Tokens[Pos + 1].Is("tran") || Tokens[Pos + 1].Is("transaction")):
-                    Pos += 2;
-                    return new Nothing();
                 case "begin":
                     Pos++;
                     var body = new List<Stmt>();
@@ -456,24 +442,16 @@ class TSql
             string kind = statement ? Peek.Lower : "";
             if (statement) list.Add(Tokens[Pos++]);
             int depth = 0, cases = 0;
-            bool values = false;
             while (Peek != null)
             {
                 var t = Peek;
                 if (t.Text == "(") depth++;
                 else if (t.Text == ")") depth--;
                 else if (t.Is("case")) cases++;
-                else if (t.Is("values")) values = true;
                 else if (depth == 0 && t.Text == ";") { Pos++; break; }
                 else if (t.Is("end") && cases > 0) cases--;
-                else if (depth == 0 && t.Kind == Kind.Word && StatementStarts.Contains(t.Text))
-                {
-                    string previous = list.Count > 0 ? list[^1].Lower : "";
-                    bool continues = (t.Is("select") && ((kind == "insert" && !values) || previous is "union" or "all" or "except" or "intersect"))
-                        || (t.Is("set") && (kind == "update" || previous == "on"))
-                        || ((t.Is("delete") || t.Is("update")) && previous == "on");
-                    if (!continues) break;
-                }
+                else if (depth == 0 && t.Kind == Kind.Word && StatementStarts.Contains(t.Text) && !(t.Is("set") && kind == "update"))
+                    break;
                 list.Add(t);
                 Pos++;
             }
