@@ -110,14 +110,7 @@ class TSql
     void Execute(string text, Scope scope, Tds w, bool inProc)
     {
         failed = null;
-        try
-        {
-            foreach (var s in Parse(text))
-            {
-                Execute(s, scope, w, inProc);
-                if (scope.Returned) break;
-            }
-        }
+        try { Execute(new Block(Parse(text)), scope, w, inProc); }
         catch (SqlError e) { Fail(w, e.Number, e.Message, inProc); }
     }
 
@@ -171,11 +164,7 @@ class TSql
                 throw new SqlError(8145, $"{name ?? "An argument"} is not a parameter for procedure {exec.Procedure}.");
             inner.Variables[target] = Evaluate(value, scope, "", "");
         }
-        foreach (var s in Parse(body))
-        {
-            Execute(s, inner, w, true);
-            if (inner.Returned) break;
-        }
+        Execute(new Block(Parse(body)), inner, w, true);
         if (exec.ReturnVariable != null) scope.Variables[exec.ReturnVariable] = inner.ReturnValue;
     }
 
