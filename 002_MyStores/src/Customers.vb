@@ -2,6 +2,7 @@ Imports System.Data.SqlClient
 
 Public Class Customers
     Dim isadd As Boolean
+    Dim id As Object
     Private Sub Customers_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         DataGridView1.AllowUserToAddRows = False
         DataGridView1.AllowUserToDeleteRows = False
@@ -30,7 +31,7 @@ Public Class Customers
             SetData("insert into Customers (Customer_name) values (@Customer_name)", name)
         Else
             SetData("update Customers set Customer_name = @Customer_name where Customer_id = @ID", _
-                    New SqlParameter("@ID", DataGridView1.CurrentRow.Cells(0).Value), name)
+                    New SqlParameter("@ID", id), name)
         End If
         MsgBox("عملیات با موفقیت انجام شد", MsgBoxStyle.Information Or _
        MsgBoxStyle.MsgBoxRight Or MsgBoxStyle.MsgBoxRtlReading)
@@ -39,12 +40,15 @@ Public Class Customers
     End Sub
 
     Private Sub btnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        id = DataGridView1.CurrentRow.Cells(0).Value
         TextBox1.Text = DataGridView1.CurrentRow.Cells(1).Value
         isadd = False
         TextBox1.Focus()
     End Sub
 
     Private Sub btnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
         Select Case (MsgBox(" آیا مطمئن هستید میخواهید مشتری با نام  " & DataGridView1.CurrentRow.Cells(1).Value & " را حذف نمائید؟", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.MsgBoxRtlReading, "اخطار"))
             Case MsgBoxResult.Yes
                 SetData("delete from Customers where Customer_id = @ID", New SqlParameter("@ID", DataGridView1.CurrentRow.Cells(0).Value))

@@ -10,9 +10,8 @@ Module Module1
         myCommand.CommandText = sqlStr
         myCommand.Parameters.AddRange(parameters)
 
-        myConnection.Open()
-
         Try
+            myConnection.Open()
             myCommand.ExecuteNonQuery()
         Catch ex As SqlException
             MessageBox.Show("Error Connecting to Database: " + ex.Message)
@@ -22,7 +21,7 @@ Module Module1
             myConnection.Dispose()
         End Try
     End Sub
-    Function GetData(ByVal sqlCommand As String) As DataTable
+    Function GetData(ByVal sqlCommand As String, ByVal ParamArray parameters() As SqlParameter) As DataTable
 
         Dim myConnection As New SqlConnection(connectionString), _
         myCommand As New SqlCommand(sqlCommand, myConnection), _
@@ -30,6 +29,7 @@ Module Module1
         myDataTable As New DataTable
 
         myAdapter.SelectCommand = myCommand
+        myCommand.Parameters.AddRange(parameters)
 
         Try
             myAdapter.Fill(myDataTable)

@@ -35,7 +35,7 @@ Public Class Orders
         If isnew = True Then
             DateTable = GetData(" SELECT IDENT_CURRENT ('Orders')+1")
         Else
-            DateTable = GetData(" select Max (Order_id) from Orders ")
+            DateTable = GetData(" select Max (Order_id) from Orders where Order_id = @Order_id", New SqlParameter("@Order_id", Fidtxt.Text))
         End If
 
         Fidtxt.Text = DateTable.Rows(0).Item(0).ToString
@@ -69,10 +69,13 @@ Public Class Orders
     End Sub
 
     Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
-        SetData("IF EXISTS (select Order_id from Orders where order_id ='" + Fidtxt.Text + "')" + _
-"insert into Orders_rows (Product_id,Order_id,Quantity)  values (" & ComboBox2.SelectedValue & ",'" & Fidtxt.Text & "','" & Quantitytxt.Text.Replace("'", "''") & "')" & _
+        ' A new invoice's number on screen is only a guess: the invoice gets its number when it is saved.
+        Dim id As New SqlParameter("@Order_id", SqlDbType.Int) With {.Direction = ParameterDirection.InputOutput, .Value = If(isnew, DBNull.Value, Fidtxt.Text)}
+        SetData("IF EXISTS (select Order_id from Orders where order_id = @Order_id)" + _
+"insert into Orders_rows (Product_id,Order_id,Quantity)  values (" & ComboBox2.SelectedValue & ",@Order_id,'" & Quantitytxt.Text.Replace("'", "''") & "')" & _
 "else begin " & "insert into Orders (Customer_id,Order_date)  values (" & ComboBox1.SelectedValue & "," & Datetxt.Text & ")" & _
-"insert into Orders_rows (Product_id,Order_id,Quantity)  values (" & ComboBox2.SelectedValue & ",'" & Fidtxt.Text & "','" & Quantitytxt.Text.Replace("'", "''") & "') End")
+"set @Order_id = SCOPE_IDENTITY() insert into Orders_rows (Product_id,Order_id,Quantity)  values (" & ComboBox2.SelectedValue & ",@Order_id,'" & Quantitytxt.Text.Replace("'", "''") & "') End", id)
+        Fidtxt.Text = id.Value.ToString
 
         MsgBox(" موفقیت امیز بودن عملیات", MsgBoxStyle.Information + MsgBoxStyle.MsgBoxRtlReading, "توجه")
         isnew = False
@@ -88,6 +91,7 @@ Public Class Orders
     End Sub
 
     Private Sub btnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
         mymsgboxresult = MsgBox(" آیا مطمئن هستید میخواهید کالای  " & DataGridView1.CurrentRow.Cells(1).Value & " را حذف نمائید؟", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question + MsgBoxStyle.MsgBoxRtlReading, "اخطار")
         If mymsgboxresult = MsgBoxResult.Yes Then
             SetData("delete from Orders_rows  where Product_id=" & DataGridView1.CurrentRow.Cells(3).Value & "and Order_id =" & DataGridView1.CurrentRow.Cells(4).Value)
@@ -98,7 +102,7 @@ Public Class Orders
     Private Sub btnDelFacture_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDelFacture.Click
         mymsgboxresult = MsgBox(" آیا مطمئن هستید میخواهید این فاکتور را حذف نمایید؟  ", MsgBoxStyle.YesNo + MsgBoxStyle.Critical + MsgBoxStyle.Question + MsgBoxStyle.MsgBoxRtlReading, "اخطار")
         If mymsgboxresult = MsgBoxResult.Yes Then
-            SetData("delete from Orders  where Order_id ='" + Fidtxt.Text + "'")
+            If isnew = False Then SetData("delete from Orders  where Order_id ='" + Fidtxt.Text + "'")
             isnew = True
             Orders_Load(sender, e)
         End If

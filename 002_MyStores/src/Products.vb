@@ -2,6 +2,7 @@ Imports System.Data.SqlClient
 
 Public Class Products
     Dim isadd As Boolean
+    Dim id As Object
     Private Sub Products_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         DataGridView1.AllowUserToAddRows = False
         DataGridView1.AllowUserToDeleteRows = False
@@ -27,12 +28,19 @@ Public Class Products
             Exit Sub
         End If
         Dim name As New SqlParameter("@Product_name", TextBox1.Text)
-        Dim price As New SqlParameter("@Price", CShort(TextBox2.Text))
+        Dim price As SqlParameter
+        Try
+            price = New SqlParameter("@Price", CShort(TextBox2.Text))
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            MsgBox("لطفا قیمت را درست وارد کنید", MsgBoxStyle.Information Or _
+                   MsgBoxStyle.MsgBoxRight Or MsgBoxStyle.MsgBoxRtlReading, "توجه")
+            Exit Sub
+        End Try
         If isadd = True Then
             SetData("insert into Products (Product_name, Price) values (@Product_name, @Price)", name, price)
         Else
             SetData("update Products set Product_name = @Product_name, Price = @Price where Product_id = @ID", _
-                    New SqlParameter("@ID", DataGridView1.CurrentRow.Cells(0).Value), name, price)
+                    New SqlParameter("@ID", id), name, price)
         End If
         MsgBox("عملیات با موفقیت انجام شد", MsgBoxStyle.Information Or _
        MsgBoxStyle.MsgBoxRight Or MsgBoxStyle.MsgBoxRtlReading)
@@ -42,6 +50,8 @@ Public Class Products
     End Sub
 
     Private Sub btnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        id = DataGridView1.CurrentRow.Cells(0).Value
         TextBox1.Text = DataGridView1.CurrentRow.Cells(1).Value
         TextBox2.Text = DataGridView1.CurrentRow.Cells(2).Value
         isadd = False
@@ -49,6 +59,7 @@ Public Class Products
     End Sub
 
     Private Sub btnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
         Select Case (MsgBox(" آیا مطمئن هستید میخواهید کالا با نام  " & DataGridView1.CurrentRow.Cells(1).Value & " را حذف نمائید؟", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.MsgBoxRtlReading, "اخطار"))
             Case MsgBoxResult.Yes
                 SetData("delete from Products where Product_id = @ID", New SqlParameter("@ID", DataGridView1.CurrentRow.Cells(0).Value))

@@ -3,6 +3,10 @@ Public Class ProductsWithLinq
     ''' True makes Save insert a new product. False makes Save update the product picked by Edit.
     ''' </summary>
     Dim isadd As Boolean
+    ''' <summary>
+    ''' The ID of the product that Edit picked, which Save updates.
+    ''' </summary>
+    Dim id As Object
     Private Sub ProductsWithLinq_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim mydata As New StoreClassesDataContext
 
@@ -36,14 +40,19 @@ Public Class ProductsWithLinq
                    MsgBoxStyle.MsgBoxRight Or MsgBoxStyle.MsgBoxRtlReading, "توجه")
             Exit Sub
         End If
+        ' Empty or non-numeric text, or a value outside -32768 to 32767, is no price.
+        Dim price As Short
+        Try
+            price = CShort(TextBox2.Text)
+        Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is OverflowException
+            MsgBox("لطفا قیمت را درست وارد کنید", MsgBoxStyle.Information Or _
+                   MsgBoxStyle.MsgBoxRight Or MsgBoxStyle.MsgBoxRtlReading, "توجه")
+            Exit Sub
+        End Try
         If isadd = True Then
-            ' The price text is converted to a Short here. Empty or non-numeric text, or a value
-            ' outside -32768 to 32767, throws before the procedure is called.
-            mydata.InsertProducts(TextBox1.Text, TextBox2.Text)
+            mydata.InsertProducts(TextBox1.Text, price)
         Else
-            ' The ID comes from the row selected when Save is pressed, not the row selected when
-            ' Edit was pressed.
-            mydata.UpdateProducts(DataGridView1.CurrentRow.Cells(0).Value, TextBox1.Text, TextBox2.Text)
+            mydata.UpdateProducts(id, TextBox1.Text, price)
         End If
         MsgBox("عملیات با موفقیت انجام شد", MsgBoxStyle.Information Or _
        MsgBoxStyle.MsgBoxRight Or MsgBoxStyle.MsgBoxRtlReading)
@@ -55,7 +64,8 @@ Public Class ProductsWithLinq
     End Sub
 
     Private Sub btnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
-        ' With no rows, CurrentRow is Nothing and this throws.
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
+        id = DataGridView1.CurrentRow.Cells(0).Value
         TextBox1.Text = DataGridView1.CurrentRow.Cells(1).Value
         TextBox2.Text = DataGridView1.CurrentRow.Cells(2).Value
         isadd = False
@@ -64,6 +74,7 @@ Public Class ProductsWithLinq
 
     Private Sub btnDel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDel.Click
         Dim mydata As New StoreClassesDataContext
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
         Select Case (MsgBox(" آیا مطمئن هستید میخواهید کالا با نام  " & DataGridView1.CurrentRow.Cells(1).Value & " را حذف نمائید؟", MsgBoxStyle.Exclamation + MsgBoxStyle.YesNo + MsgBoxStyle.MsgBoxRtlReading, "اخطار"))
             Case MsgBoxResult.Yes
                 ' Runs only after Yes. Any other answer keeps the product.

@@ -3,16 +3,20 @@ Public Class CustomersTests
     Public Sub AddEditDeleteAndEmptyName()
         Dim form As New Customers
         form.Show()
-        Find(form, "TextBox1").Text = "Reza"
-        Click(form, "btnSave")
-        Assert.Contains("Reza", Rows(form))
+        For Each customer In {"Reza", "Ali"}
+            Find(form, "TextBox1").Text = customer
+            Click(form, "btnSave")
+            Assert.Contains(customer, Rows(form))
+        Next
 
         SelectRow(form, "Reza")
         Click(form, "btnEdit")
+        SelectRow(form, "Ali")
         Find(form, "TextBox1").Text = "Reza Ahmadi"
         Click(form, "btnSave")
         Assert.Contains("Reza Ahmadi", Rows(form))
         Assert.DoesNotContain("Reza", Rows(form))
+        Assert.Contains("Ali", Rows(form))
 
         SelectRow(form, "Reza Ahmadi")
         Click(form, "btnDel", DialogResult.No)

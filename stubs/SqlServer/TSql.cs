@@ -195,7 +195,17 @@ class TSql
     void RunSql(List<Token> tokens, Scope scope, Tds w, bool inProc)
     {
         string first = tokens[0].Lower;
-        if (first == "set") return; // session options change nothing here
+        if (first == "set")
+        {
+            // SET @variable = value assigns; any other SET is a session option, which changes nothing here.
+            if (tokens.Count > 2 && tokens[1].Kind == Kind.Var && tokens[2].Text == "=")
+            {
+                if (!scope.Variables.ContainsKey(tokens[1].Text))
+                    throw new SqlError(137, $"Must declare the scalar variable \"{tokens[1].Text}\".");
+                scope.Variables[tokens[1].Text] = Evaluate(tokens.Skip(3).ToList(), scope, "", "");
+            }
+            return;
+        }
         var sql = Translate(tokens, scope, out var bind);
         byte done = inProc ? Tds.DONEINPROC : Tds.DONE;
         ushort command = first switch { "select" => 0xC1, "insert" => 0xC3, "delete" => 0xC4, "update" => 0xC5, _ => 0 };
@@ -327,14 +337,17 @@ class TSql
             var t = tokens[i];
             bool next(int k, string text) => i + k < tokens.Count && tokens[i + k].Text.Equals(text, StringComparison.OrdinalIgnoreCase);
             if ((t.Kind is Kind.Word or Kind.Name) && t.Lower == "dbo" && next(1, ".")) { i++; continue; }
+            // A table that has never had a row gives its seed, which is 1 in Store.sql.
             if (t.Is("ident_current") && next(1, "(") && i + 3 < tokens.Count && tokens[i + 2].Kind == Kind.Str && next(3, ")"))
             {
                 var table = tokens[i + 2].Text.Replace("[", "").Replace("]", "");
                 table = Regex.Replace(table, @"^dbo\.", "", RegexOptions.IgnoreCase).Replace("'", "''");
-                output.Add($"(select coalesce((select seq from sqlite_sequence where name = '{table}' collate nocase), 0))");
+                output.Add($"(select coalesce((select seq from sqlite_sequence where name = '{table}' collate nocase), 1))");
                 i += 3;
                 continue;
             }
+            // The identity of the row that this batch inserted last (the programs ask right after the insert).
+            if (t.Is("scope_identity") && next(1, "(") && next(2, ")")) { output.Add("last_insert_rowid()"); i += 2; continue; }
             if (t.Is("identity"))
             {
                 int k = output.FindLastIndex(o => o.Equals("int", StringComparison.OrdinalIgnoreCase));
