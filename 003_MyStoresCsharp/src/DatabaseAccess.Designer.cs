@@ -24,10 +24,10 @@ namespace MyStores_Csharp
 
             sqlCmd.CommandText = sqlStr;
 
-            sqlConnection.Open();
-
             try
             {
+                sqlConnection.Open();
+
                 // Execute the command
 
                 sqlCmd.ExecuteNonQuery();
@@ -38,6 +38,10 @@ namespace MyStores_Csharp
                 // Display an error
 
                 System.Windows.Forms.MessageBox.Show("Error Connecting to Database: " + ex.Message);
+
+                // End the program, so that no caller goes on as if the database had answered
+
+                Environment.Exit(0);
             }
 
             finally
@@ -84,6 +88,10 @@ namespace MyStores_Csharp
                 // Display an error
 
                 System.Windows.Forms.MessageBox.Show("Error Connecting to Database: " + ex.Message);
+
+                // End the program, so that no caller goes on as if the database had answered
+
+                Environment.Exit(0);
             }
             finally
             {
