@@ -4,21 +4,21 @@ Public Class Orders
     Dim table As DataTable = New DataTable
     Dim ProductTable As DataTable = New DataTable 'ایجاد یک جدول برای ذخیره اطلاعات کالا
     Dim CustomerTable As DataTable = New DataTable 'ایجاد یک جدول برای ذخیره اطلاعات مشتری
-    Dim DateTable As DataTable = New DataTable
+    Dim OrderIdTable As DataTable = New DataTable
     Dim isnew = True
     Dim mymsgboxresult As MsgBoxResult
 
     Private Sub Orders_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         '------ ایجاد اطلاعات سرتاریخ
         Dim persianDate As PersianCalendar = New PersianCalendar()
-        Dim PDate = persianDate.GetYear(Date.Now).ToString.Substring(2, 2)
+        Dim PYear = persianDate.GetYear(Date.Now).ToString.Substring(2, 2)
         Dim PMonth = persianDate.GetMonth(Date.Now).ToString
         Dim PDay = persianDate.GetDayOfMonth(Date.Now).ToString
 
         If Len(PMonth) = 1 Then PMonth = "0" + PMonth
         If Len(PDay) = 1 Then PDay = "0" + PDay
 
-        Datetxt.Text = PDate + PMonth + PDay
+        Datetxt.Text = PYear + PMonth + PDay
 
         '----------بندهای دیگر
         DataGridView1.AllowUserToAddRows = False 'این کد باعث میشود که سطر جدید ناشناخته ای برای کاربر ایجاد نشود
@@ -33,12 +33,12 @@ Public Class Orders
 
 
         If isnew = True Then
-            DateTable = GetData(" SELECT IDENT_CURRENT ('Orders')+1")
+            OrderIdTable = GetData(" SELECT IDENT_CURRENT ('Orders')+1")
         Else
-            DateTable = GetData(" select Max (Order_id) from Orders where Order_id = @Order_id", New SqlParameter("@Order_id", Fidtxt.Text))
+            OrderIdTable = GetData(" select Max (Order_id) from Orders where Order_id = @Order_id", New SqlParameter("@Order_id", Fidtxt.Text))
         End If
 
-        Fidtxt.Text = DateTable.Rows(0).Item(0).ToString
+        Fidtxt.Text = OrderIdTable.Rows(0).Item(0).ToString
         table = GetData("Select Products .* , Orders_rows.* , Products .Price *Orders_rows.Quantity Majmoo from Products join Orders_rows on Products .Product_id = Orders_rows.Product_id where Order_id = " & Fidtxt.Text)
 
         DataGridView1.DataSource = table
