@@ -1,5 +1,3 @@
-Imports System.Data.SqlClient
-
 Public Class Customers
     Dim isadd As Boolean
     Dim id As Object
